@@ -99,6 +99,12 @@ Public Class Settings4
 End Class
 
 ''' <summary>
+''' One block, kept under its key in "blocks". Nothing reads a member of it, so it has none.
+''' </summary>
+Public Class Block4
+End Class
+
+''' <summary>
 ''' This class pairs a process with a window caption and carries no JsonProperty names. It holds the
 ''' Process reference and never disposes it.
 ''' </summary>
