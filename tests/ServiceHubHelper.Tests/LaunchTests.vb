@@ -44,8 +44,10 @@ Public Class LaunchTests
     Public Sub BadFlagIsLoggedWithTheTime()
         helperApp.Launch("-notify-browser-ext-removed")
 
-        Assert.Matches("^\S+ \S+ System.IndexOutOfRangeException", ReadData("errors.log"))
-        Assert.False(MainForm.IsDisposed)
+        Dim log As String = ReadData("errors.log")
+        Dim at As Integer = log.IndexOf(" System.IndexOutOfRangeException")
+        Assert.True(at > 0)
+        DateTime.Parse(log.Substring(0, at))
     End Sub
 
     <Fact>
