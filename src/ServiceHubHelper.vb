@@ -16,7 +16,7 @@ Public Class ServiceHubHelper
     ''' <summary>
     ''' A file in the helper's own data folder, under the user's LocalApplicationData folder.
     ''' </summary>
-    Friend Shared Function DataFile(name As String) As String
+    Private Shared Function DataFile(name As String) As String
         Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "ServiceHubHelper", name)
     End Function
 
@@ -61,8 +61,9 @@ Public Class ServiceHubHelper
     End Sub
 
     Public Sub DeleteStats()
-        If File.Exists(DataFile("stats.txt")) Then
-            File.Delete(DataFile("stats.txt"))
+        Dim statsFile As String = DataFile("stats.txt")
+        If File.Exists(statsFile) Then
+            File.Delete(statsFile)
         End If
     End Sub
 
