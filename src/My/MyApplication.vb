@@ -10,10 +10,7 @@ Namespace My
         ''' </summary>
         Private Sub MyApplication_StartupNextInstance(sender As Object, e As StartupNextInstanceEventArgs) Handles Me.StartupNextInstance
             Try
-                Dim args As New List(Of String)
-                For Each arg As String In e.CommandLine.ToArray()
-                    args.Add(arg)
-                Next
+                Dim args As New List(Of String)(e.CommandLine)
 
                 If args.Count > 0 Then
                     ' Only the first argument picks the action, matched by prefix, so a longer
